@@ -1,0 +1,4 @@
+Partial Public Class MainWindow
+    Inherits Odyssey.Controls.RibbonWindow
+
+End Class

@@ -1,0 +1,242 @@
+Imports System.IO
+Imports Microsoft.Win32
+Imports Microsoft.WindowsAPICodePack.Dialogs
+Imports Microsoft.WindowsAPICodePack.Taskbar
+Imports Odyssey.Controls
+
+Partial Public Class MainWindow
+    Inherits Odyssey.Controls.RibbonWindow
+
+    Private jumpList As JumpList
+    Public WithEvents vox As New SpeechLib.SpVoice
+    Public RateOfSpeech As Integer = 5
+
+    Friend WithEvents MainBar As Odyssey.Controls.RibbonBar
+    Friend WithEvents FileMenuItem As Odyssey.Controls.RibbonApplicationMenu
+    Friend WithEvents ResentFilesMenu As System.Windows.Controls.StackPanel
+    Friend WithEvents NewMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents OpenMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents CloseMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents CloseAllMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents SaveMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents SaveAsMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents SaveAllMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents ImportMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents ExportMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents ExportArciveMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents ExportSoundMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents PrintMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents ExitMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents NewButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents OpenButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents SaveButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents PrintButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents ShowNewMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents ShowOpenMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents ShowSaveMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents ShowPrintMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents MainMenuMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents RibbonbarMenuItem As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents CommonTabItem As Odyssey.Controls.RibbonTabItem
+    Friend WithEvents CommonUndoButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CommonRedoButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CommonCutButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CommonCopyButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CommonPasteButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CommonImageButton As Odyssey.Controls.RibbonDropDownButton
+    Friend WithEvents CommonImageFromFileButton As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents CommonImageFromClipboardButton As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents CommonDateButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CommonTimeButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CommonfontComboFast As System.Windows.Controls.ComboBox
+    Friend WithEvents CommonFontSizeComboBox As System.Windows.Controls.ComboBox
+    Friend WithEvents CommonFontColorComboBox As System.Windows.Controls.ComboBox
+    Friend WithEvents CommonBoldButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CommonItalicButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CommonUnderlineButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CommonBulletListButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CommonNumberListButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CommonAlignLeftButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CommonAlignCenterButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CommonAlignRightButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CommonTextToSpeechButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CommonAboutButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents EditTab As Odyssey.Controls.RibbonTabItem
+    Friend WithEvents UndoButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents RedoButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CutButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents CopyButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents PasteButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents DeleteButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents SelectAllButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents InsertTab As Odyssey.Controls.RibbonTabItem
+    Friend WithEvents ImageButton As Odyssey.Controls.RibbonDropDownButton
+    Friend WithEvents ImageFromFileButton As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents ImageFromClipboardButton As Odyssey.Controls.RibbonMenuItem
+    Friend WithEvents LinkButton As Odyssey.Controls.RibbonDropDownButton
+    Friend WithEvents LinkComboBox As System.Windows.Controls.TextBox
+    Friend WithEvents DateButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents TimeButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents FormatTab As Odyssey.Controls.RibbonTabItem
+    Friend WithEvents fontComboFast As System.Windows.Controls.ComboBox
+    Friend WithEvents FontSizeComboBox As System.Windows.Controls.ComboBox
+    Friend WithEvents FontColorComboBox As System.Windows.Controls.ComboBox
+    Friend WithEvents BoldButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents ItalicButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents UnderlineButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents BulletListButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents NumberListButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents AlignLeftButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents AlignCenterButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents AlignRightButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents AlignJustifyButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents TextToSpeechButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents OptionsButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents HelpTabItem As Odyssey.Controls.RibbonTabItem
+    Friend WithEvents WebHostButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents ReportButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents HelpUsButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents HomepageButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents AboutButton As Odyssey.Controls.RibbonButton
+    Friend WithEvents NameButton As System.Windows.Controls.Label
+    Friend WithEvents FormatButton As System.Windows.Controls.Label
+    Friend WithEvents SizeButton As System.Windows.Controls.Label
+    Friend WithEvents LineButton As System.Windows.Controls.Label
+
+    Public Sub New()
+        InitializeComponent()
+    End Sub
+
+#Region "File/Project"
+    Public Sub NewDocument(ByVal title As String)
+        ' With an empty TabCell there is no current tab to deselect, so the first document skips
+        ' this step.
+        If TabCell.Items.Count > 0 Then
+            SelectedDocument.IsSelected = False
+        End If
+        Dim newdoc As New FileBox(title)
+
+        TabCell.Items.Add(newdoc)
+        ResizeTabs(TabCell)
+        ' SetFileType and Focus below go through SelectedDocument rather than newdoc, so they
+        ' expect it to refer to the tab selected here.
+        newdoc.IsSelected = True ' Select new tab item
+        SelectedDocument.SetFileType("Rich Text Document") ' Set the default file format
+        SelectedDocument.TBox.Focus() ' Set focus for tool
+    End Sub
+
+    ''' <summary>
+    ''' Fills file's editor from disk. Only the ".rtf" extension is read as RTF; every other
+    ''' extension is read as plain text. The comparison is case-sensitive, so "NOTES.RTF" loads as
+    ''' text and its format becomes ".RTF".
+    ''' </summary>
+    Public Sub LoadDocument(ByVal file As FileBox, ByVal filename As String)
+        file.DocumentName = filename
+        Dim inf As New System.IO.FileInfo(filename)
+        ' Only the file name is shown as the title, for example "docs\a.rtf" gives "a.rtf".
+        SelectedDocument.SetDocumentTitle(inf.Name) ' Set the document title
+        Dim stream As FileStream = System.IO.File.OpenRead(inf.FullName)
+        ' The range spans the entire document, so Load replaces everything already in the editor
+        ' instead of appending.
+        Dim textr As New System.Windows.Documents.TextRange(file.TBox.Document.ContentStart, file.TBox.Document.ContentEnd)
+        If inf.Extension = ".rtf" Then ' Open file
+            textr.Load(stream, System.Windows.DataFormats.Rtf) ' Load as rtf
+            file.SetFileType("Rich Text Document") ' Set format
+        Else
+            textr.Load(stream, System.Windows.DataFormats.Text) ' Load as text
+        End If
+        ' Closed only after Load returns, since Load reads from the open stream.
+        stream.Close() ' Close stream
+        ' The format is set after the stream is closed; ".rtf" was already labelled above and is
+        ' skipped here, and any other extension is stored as it stands, for example ".log".
+        If inf.Extension = ".txt" Then
+            file.SetFileType("Plan Text Document") ' Set format
+        ElseIf Not inf.Extension = ".rtf" Then
+            file.SetFileType(inf.Extension) ' Set format
+        End If
+        ' Cleared after loading, so freshly opened content starts out as unchanged.
+        file.FileChanged = False ' Reset filechanged
+        UpdateButtons()
+    End Sub
+
+    ''' <summary>
+    ''' Writes the whole editor content to filename. The title and path are updated before the file
+    ''' is opened, and only ".rtf" keeps formatting, so "a.md" is written as plain text with format
+    ''' ".md".
+    ''' </summary>
+    Public Sub SaveDocument(ByVal filen As FileBox, ByVal filename As String)
+        Dim inf As New System.IO.FileInfo(filename)
+        filen.SetDocumentTitle(inf.Name) ' Set the document title
+        filen.DocumentName = filename ' Set file path
+        ' FileMode.Create truncates an existing file, so a shorter document leaves no old bytes
+        ' behind, and a missing file is created.
+        Dim Stream As FileStream = File.Open(filename, FileMode.Create)
+        Dim textr As New System.Windows.Documents.TextRange(filen.TBox.Document.ContentStart, filen.TBox.Document.ContentEnd)
+        If inf.Extension = ".rtf" Then
+            textr.Save(Stream, System.Windows.DataFormats.Rtf)
+            filen.FileFormat = "Rich Text Document" ' Set format
+        ElseIf inf.Extension = ".txt" Then
+            textr.Save(Stream, System.Windows.DataFormats.Text)
+            filen.FileFormat = "Plan Text Document" ' Set format
+        Else
+            textr.Save(Stream, System.Windows.DataFormats.Text)
+            ' The raw extension, for example ".md", becomes the format label for any type other
+            ' than ".rtf" and ".txt".
+            SelectedDocument.FileFormat = inf.Extension ' Set format
+        End If
+        Stream.Close()
+        SelectedDocument.FileChanged = False ' Reset filechanged
+        ' Both Save controls stay off while the document matches what was just written.
+        SaveMenuItem.IsEnabled = False ' Disable the Save
+        SaveButton.IsEnabled = False ' Disable the Save Button
+    End Sub
+
+    Private Sub CloseDocument(ByVal file As FileBox)
+        TabCell.Items.Remove(file)
+        ResizeTabs(TabCell)
+    End Sub
+
+    ''' <summary>
+    ''' Adds to dialog.Filters in place and returns that same collection, so calling this twice on
+    ''' one dialog lists every filter twice.
+    ''' </summary>
+    Public Function GetOpenDialogFilters(ByVal dialog As CommonOpenFileDialog) As CommonFileDialogFilterCollection
+        Dim DefinedFilters As CommonFileDialogFilterCollection
+        DefinedFilters = dialog.Filters
+        ' Patterns in one filter are separated by semicolons; this entry is listed first so both
+        ' supported types show together.
+        DefinedFilters.Add(New CommonFileDialogFilter("Supported Documents", "*.rtf;*.txt"))
+        DefinedFilters.Add(New CommonFileDialogFilter("Rich Text Documents", "*.rtf"))
+        DefinedFilters.Add(New CommonFileDialogFilter("Plan Text Documents", "*.txt"))
+        ' "*.*" keeps files with any other extension reachable; they are loaded as plain text.
+        DefinedFilters.Add(New CommonFileDialogFilter("All Files", "*.*"))
+
+        Return DefinedFilters
+    End Function
+
+    ''' <summary>
+    ''' Unlike the open dialog, there is no combined entry here, so each choice names a single type.
+    ''' </summary>
+    Public Function GetSaveDialogFilters(ByVal dialog As CommonSaveFileDialog) As CommonFileDialogFilterCollection
+        Dim DefinedFilters As CommonFileDialogFilterCollection
+        DefinedFilters = dialog.Filters
+        DefinedFilters.Add(New CommonFileDialogFilter("Rich Text Documents", "*.rtf"))
+        DefinedFilters.Add(New CommonFileDialogFilter("Plan Text Documents", "*.txt"))
+        DefinedFilters.Add(New CommonFileDialogFilter("All Files", "*.*"))
+
+        Return DefinedFilters
+    End Function
+#End Region
+
+    Private Sub ResizeTabs(ByVal Tab As System.Windows.Controls.TabControl)
+        ' Mode 0 leaves the tab sizes untouched.
+        If My.Settings.Options_Tabs_SizeMode = 0 Then
+            Return
+        End If
+        If My.Settings.Options_Tabs_SizeMode = 1 Then
+
+        Else
+
+        End If
+    End Sub
+End Class
