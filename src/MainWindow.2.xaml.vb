@@ -152,6 +152,7 @@ Partial Public Class MainWindow
                 If CoreHelpers.RunningOnWin7 = True Then TaskbarManager.Instance.SetProgressValue(p, My.Application.StartUpFileNames.Count)
             Next
 
+            loading.CanClose = True
             loading.Close()
 
         Else

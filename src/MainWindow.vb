@@ -22,7 +22,6 @@ Partial Public Class MainWindow
     ''' Every command acts on this tab, so the handlers assume a tab is open and selected.
     ''' </summary>
     Private SelectedDocument As FileBox
-    Friend WithEvents TabCell As System.Windows.Controls.TabControl
 
 #Region "File Menu"
 
@@ -94,6 +93,7 @@ Partial Public Class MainWindow
                         My.Settings.Options_RecentFiles.Add(SelectedDocument.DocumentName)
                     End If
                 Next
+                LFD.CanClose = True
                 LFD.Close()
             End If
         End If
