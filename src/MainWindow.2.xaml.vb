@@ -141,7 +141,7 @@ Partial Public Class MainWindow
                 ' of startup files.
                 TaskbarManager.Instance.SetProgressValue(0, My.Application.StartUpFileNames.Count)
             End If
-            Dim p As Integer = 1
+            Dim p As Integer = 0
             For Each item As String In My.Application.StartUpFileNames
                 Dim fileInfo As New FileInfo(item)
                 NewDocument(fileInfo.Name)
@@ -267,7 +267,6 @@ Partial Public Class MainWindow
                 End If
             Else
                 CloseDocument(SelectedDocument)
-                Exit Sub
             End If
         Loop
 

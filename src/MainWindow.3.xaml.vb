@@ -79,7 +79,7 @@ Partial Public Class MainWindow
                     TaskbarManager.Instance.SetProgressValue(0, NewOpenFileDialog.FileNames.Count)
                 End If
 
-                Dim x As Integer = 1
+                Dim x As Integer = 0
 
 
                 For Each FileName In NewOpenFileDialog.FileNames
@@ -176,9 +176,8 @@ Partial Public Class MainWindow
         If e.Key = Key.Enter Then
 
             Try
-                ' The hyperlink range spans from the document start to the document end, not the
-                ' selection.
-                Dim Link As New Hyperlink(SelectedDocument.TBox.CaretPosition.DocumentStart, SelectedDocument.TBox.CaretPosition.DocumentEnd)
+                ' The hyperlink range spans the selection.
+                Dim Link As New Hyperlink(SelectedDocument.TBox.Selection.Start, SelectedDocument.TBox.Selection.End)
                 ' The Uri constructor throws for text that is not an absolute URI, such as
                 ' "example" with no scheme. The catch below shows the error.
                 Dim Location As Uri = New Uri(LinkComboBox.Text)

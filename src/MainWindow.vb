@@ -288,9 +288,10 @@ Partial Public Class MainWindow
                 ts.Close()
                 Dim zpsi As New ProcessStartInfo(My.Application.Info.DirectoryPath & "\Tools\7z.exe")
                 zpsi.CreateNoWindow = True
+                zpsi.WorkingDirectory = My.Application.Info.DirectoryPath
                 ' Saving to C:\out\a.zip gives: a "C:\out\a.zip" .\Tools\temp\*. The quotes keep
-                ' paths with spaces intact. The relative source path resolves against the current
-                ' directory, not the application folder. Every file in that folder goes into the
+                ' paths with spaces intact. 7z runs in the application folder, so the relative source
+                ' path names the folder of the copy. Every file in that folder goes into the
                 ' archive.
                 Dim a As String = "a """ & sfd.FileName & """ .\Tools\temp\*"
                 zpsi.Arguments = a
@@ -326,6 +327,7 @@ Partial Public Class MainWindow
                 ts.Close()
                 Dim zpsi As New ProcessStartInfo(My.Application.Info.DirectoryPath & "\Tools\7z.exe")
                 zpsi.CreateNoWindow = True
+                zpsi.WorkingDirectory = My.Application.Info.DirectoryPath
                 Dim a As String = "a """ & sfd.FileName & """ .\Tools\temp\*"
                 zpsi.Arguments = a
                 zpsi.WindowStyle = ProcessWindowStyle.Hidden

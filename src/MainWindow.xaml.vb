@@ -35,8 +35,7 @@ Partial Public Class MainWindow
 
     ''' <summary>
     ''' Fills file's editor from disk. Only the ".rtf" extension is read as RTF; every other
-    ''' extension is read as plain text. The comparison is case-sensitive, so "NOTES.RTF" loads as
-    ''' text and its format becomes ".RTF".
+    ''' extension is read as plain text. The comparison ignores case, so "NOTES.RTF" loads as RTF.
     ''' </summary>
     Public Sub LoadDocument(ByVal file As FileBox, ByVal filename As String)
         file.DocumentName = filename
@@ -47,7 +46,7 @@ Partial Public Class MainWindow
         ' The range spans the entire document, so Load replaces everything already in the editor
         ' instead of appending.
         Dim textr As New System.Windows.Documents.TextRange(file.TBox.Document.ContentStart, file.TBox.Document.ContentEnd)
-        If inf.Extension = ".rtf" Then ' Open file
+        If inf.Extension.ToLowerInvariant() = ".rtf" Then ' Open file
             textr.Load(stream, System.Windows.DataFormats.Rtf) ' Load as rtf
             file.SetFileType("Rich Text Document") ' Set format
         Else
@@ -57,9 +56,9 @@ Partial Public Class MainWindow
         stream.Close() ' Close stream
         ' The format is set after the stream is closed; ".rtf" was already labelled above and is
         ' skipped here, and any other extension is stored as it stands, for example ".log".
-        If inf.Extension = ".txt" Then
+        If inf.Extension.ToLowerInvariant() = ".txt" Then
             file.SetFileType("Plan Text Document") ' Set format
-        ElseIf Not inf.Extension = ".rtf" Then
+        ElseIf Not inf.Extension.ToLowerInvariant() = ".rtf" Then
             file.SetFileType(inf.Extension) ' Set format
         End If
         ' Cleared after loading, so freshly opened content starts out as unchanged.
@@ -80,20 +79,20 @@ Partial Public Class MainWindow
         ' behind, and a missing file is created.
         Dim Stream As FileStream = File.Open(filename, FileMode.Create)
         Dim textr As New System.Windows.Documents.TextRange(filen.TBox.Document.ContentStart, filen.TBox.Document.ContentEnd)
-        If inf.Extension = ".rtf" Then
+        If inf.Extension.ToLowerInvariant() = ".rtf" Then
             textr.Save(Stream, System.Windows.DataFormats.Rtf)
             filen.FileFormat = "Rich Text Document" ' Set format
-        ElseIf inf.Extension = ".txt" Then
+        ElseIf inf.Extension.ToLowerInvariant() = ".txt" Then
             textr.Save(Stream, System.Windows.DataFormats.Text)
             filen.FileFormat = "Plan Text Document" ' Set format
         Else
             textr.Save(Stream, System.Windows.DataFormats.Text)
             ' The raw extension, for example ".md", becomes the format label for any type other
             ' than ".rtf" and ".txt".
-            SelectedDocument.FileFormat = inf.Extension ' Set format
+            filen.FileFormat = inf.Extension ' Set format
         End If
         Stream.Close()
-        SelectedDocument.FileChanged = False ' Reset filechanged
+        filen.FileChanged = False ' Reset filechanged
         ' Both Save controls stay off while the document matches what was just written.
         SaveMenuItem.IsEnabled = False ' Disable the Save
         SaveButton.IsEnabled = False ' Disable the Save Button
