@@ -248,6 +248,12 @@ Partial Public Class MainWindow
         End If
     End Sub
     Private Sub FontColorMenuItem_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs)
+        ' Each colour combo's items show their colour as their foreground, which the selected text
+        ' takes.
+        Dim ColorItem As ComboBoxItem = CType(sender, ComboBox).SelectedItem
+        If TabCell.Items.Contains(SelectedDocument) = True And ColorItem IsNot Nothing Then
+            SelectedDocument.TBox.Selection.ApplyPropertyValue(TextElement.ForegroundProperty, ColorItem.Foreground)
+        End If
     End Sub
 
     Private Sub BoldMenuItem_Click(ByVal sender As System.Object, ByVal e As System.Windows.RoutedEventArgs) _

@@ -140,10 +140,14 @@ Partial Public Class MainWindow
         If My.Settings.Options_Tabs_SizeMode = 0 Then
             Return
         End If
-        If My.Settings.Options_Tabs_SizeMode = 1 Then
-
-        Else
-
-        End If
+        ' Mode 1 shares TabCell's width, less the margins of its header row, equally among the
+        ' tabs; mode 2 gives every tab one fixed width.
+        For Each Item As FileBox In Tab.Items
+            If My.Settings.Options_Tabs_SizeMode = 1 Then
+                Item.Width = Math.Max(0, (Tab.ActualWidth - 8) / Tab.Items.Count)
+            Else
+                Item.Width = 150
+            End If
+        Next
     End Sub
 End Class
