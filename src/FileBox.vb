@@ -1,11 +1,11 @@
 Imports System.Windows
 Imports System.Windows.Controls
-Imports System.Windows.Input
 Imports Text_Viewer.MessageHelper
 
 ''' <summary>
-''' One open document: a tab holding its editor. The header is the tab's close button, so that
-''' CloseDoc finds the tab as the button's parent; a press on the title selects the tab.
+''' One open document: a tab holding its editor. The header is a button that selects the tab and
+''' holds the close mark; a press on the mark raises CloseTabEvent from the header, so that CloseDoc
+''' finds the tab as the button's parent.
 ''' </summary>
 Public Class FileBox
     Inherits TabItem
@@ -28,16 +28,16 @@ Public Class FileBox
     Public FileFormat As String
     Public FileChanged As Boolean
 
-    Private ReadOnly CloseButton As New Button
+    Private ReadOnly HeaderButton As New Button
     Private ReadOnly TitleText As New TextBlock
-    Private ReadOnly CloseMark As New TextBlock With {.Text = " ×", .Visibility = Visibility.Collapsed}
+    Private ReadOnly CloseMark As New Button With {.Content = "×", .Margin = New Thickness(4, 0, 0, 0), .Visibility = Visibility.Collapsed}
 
     Public Sub New(ByVal title As String)
         Dim HeaderPanel As New StackPanel With {.Orientation = Orientation.Horizontal}
         HeaderPanel.Children.Add(TitleText)
         HeaderPanel.Children.Add(CloseMark)
-        CloseButton.Content = HeaderPanel
-        Header = CloseButton
+        HeaderButton.Content = HeaderPanel
+        Header = HeaderButton
         Content = TBox
         SetDocumentTitle(title)
 
@@ -56,7 +56,8 @@ Public Class FileBox
         AddMenuItem("Save", SaveTabEvent)
         AddMenuItem("Save As", SaveAsTabEvent)
 
-        AddHandler CloseButton.Click, AddressOf CloseButton_Click
+        AddHandler HeaderButton.Click, Sub() IsSelected = True
+        AddHandler CloseMark.Click, AddressOf CloseMark_Click
         AddHandler TBox.TextChanged, AddressOf TBox_TextChanged
         AddHandler TBox.SelectionChanged, AddressOf TBox_SelectionChanged
     End Sub
@@ -83,12 +84,10 @@ Public Class FileBox
         CloseMark.Visibility = Visibility.Visible
     End Sub
 
-    Private Sub CloseButton_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)
-        If CloseMark.IsMouseOver Then
-            CloseButton.RaiseEvent(New RoutedEventArgs(CloseTabEvent))
-        Else
-            IsSelected = True
-        End If
+    Private Sub CloseMark_Click(ByVal sender As Object, ByVal e As RoutedEventArgs)
+        ' Handled, so that the header's Click, which this one bubbles to, does not select the tab.
+        e.Handled = True
+        HeaderButton.RaiseEvent(New RoutedEventArgs(CloseTabEvent))
     End Sub
 
     Private Sub TBox_TextChanged(ByVal sender As Object, ByVal e As TextChangedEventArgs)
