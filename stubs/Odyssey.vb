@@ -55,10 +55,7 @@ Namespace Odyssey.Controls
             End Get
         End Property
 
-        Public Property Title As String
-            Get
-                Return Caption.Text
-            End Get
+        Public WriteOnly Property Title As String
             Set(ByVal value As String)
                 Caption.Text = value
             End Set
@@ -76,10 +73,7 @@ Namespace Odyssey.Controls
         ''' <summary>
         ''' Puts the quick access toolbar above the tabs or below them.
         ''' </summary>
-        Public Property ToolbarPlacement As QAPlacement
-            Get
-                Return If(GetDock(QuickAccess) = Dock.Bottom, QAPlacement.Bottom, QAPlacement.Top)
-            End Get
+        Public WriteOnly Property ToolbarPlacement As QAPlacement
             Set(ByVal value As QAPlacement)
                 SetDock(QuickAccess, If(value = QAPlacement.Bottom, Dock.Bottom, Dock.Top))
             End Set

@@ -70,10 +70,7 @@ Namespace Microsoft.WindowsAPICodePack.Dialogs
             MyBase.New(New Global.Microsoft.Win32.OpenFileDialog)
         End Sub
 
-        Public Property Multiselect As Boolean
-            Get
-                Return DirectCast(Dialog, Global.Microsoft.Win32.OpenFileDialog).Multiselect
-            End Get
+        Public WriteOnly Property Multiselect As Boolean
             Set(ByVal value As Boolean)
                 DirectCast(Dialog, Global.Microsoft.Win32.OpenFileDialog).Multiselect = value
             End Set
