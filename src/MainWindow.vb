@@ -76,7 +76,7 @@ Partial Public Class MainWindow
         Else
             Dim dlg As New OpenFileDialog
             dlg.Multiselect = True
-            dlg.Filter = "Supported Documents(.rtf,.txt)|*.rtf;*.txt|Rich Text Documents(.rtf)|*.rtf|Plan Text Documents(.txt)|*.txt|All Files(.)|*."
+            dlg.Filter = "Supported Documents(.rtf,.txt)|*.rtf;*.txt|Rich Text Documents(.rtf)|*.rtf|Plan Text Documents(.txt)|*.txt|All Files(.)|*.*"
             Dim dr As Nullable(Of Boolean)
             dr = dlg.ShowDialog()
             ' A Nothing result counts as not confirmed, the same as cancel.
@@ -127,7 +127,7 @@ Partial Public Class MainWindow
                         End If
                     Else
                         Dim sfd As New Microsoft.Win32.SaveFileDialog
-                        sfd.Filter = "Supported Documents(.rtf, .txt)|*.rtf;*.txt|Rich Text Documents(.rtf)|*.rtf|Plan Text Documents(.txt)|*.txt|All Files(.)|*."
+                        sfd.Filter = "Supported Documents(.rtf, .txt)|*.rtf;*.txt|Rich Text Documents(.rtf)|*.rtf|Plan Text Documents(.txt)|*.txt|All Files(.)|*.*"
                         Dim isd As Boolean? = sfd.ShowDialog()
                         If isd Then
                             SaveDocument(SelectedDocument, sfd.FileName)
@@ -160,10 +160,17 @@ Partial Public Class MainWindow
                     If My.Computer.FileSystem.FileExists(SelectedDocument.DocumentName) Then
                         SaveDocument(SelectedDocument, SelectedDocument.DocumentName)
                         CloseDocument(SelectedDocument)
-                    Else
+                    ElseIf CoreHelpers.RunningOnVista Or CoreHelpers.RunningOnWin7 Then
                         Dim sfd As New CommonSaveFileDialog
                         GetSaveDialogFilters(sfd)
                         If sfd.ShowDialog() = CommonFileDialogResult.OK Then
+                            SaveDocument(SelectedDocument, sfd.FileName)
+                            CloseDocument(SelectedDocument)
+                        End If
+                    Else
+                        Dim sfd As New Microsoft.Win32.SaveFileDialog
+                        sfd.Filter = "Supported Documents(.rtf, .txt)|*.rtf;*.txt|Rich Text Documents(.rtf)|*.rtf|Plan Text Documents(.txt)|*.txt|All Files(.)|*.*"
+                        If sfd.ShowDialog() = True Then
                             SaveDocument(SelectedDocument, sfd.FileName)
                             CloseDocument(SelectedDocument)
                         End If
@@ -195,7 +202,7 @@ Partial Public Class MainWindow
                 End If
             Else
                 Dim sfd As New Microsoft.Win32.SaveFileDialog()
-                sfd.Filter = "Supported Documents(.rtf, .txt)|*.rtf;*.txt|Rich Text Documents(.rtf)|*.rtf|Plan Text Documents(.txt)|*.txt|All Files(.)|*."
+                sfd.Filter = "Supported Documents(.rtf, .txt)|*.rtf;*.txt|Rich Text Documents(.rtf)|*.rtf|Plan Text Documents(.txt)|*.txt|All Files(.)|*.*"
                 Dim ifd As Boolean?
                 ifd = sfd.ShowDialog()
                 If ifd Then
@@ -225,7 +232,7 @@ Partial Public Class MainWindow
             End If
         Else
             Dim sfd As New Microsoft.Win32.SaveFileDialog()
-            sfd.Filter = "Supported Documents(.rtf, .txt)|*.rtf;*.txt|Rich Text Documents(.rtf)|*.rtf|Plan Text Documents(.txt)|*.txt|All Files(.)|*."
+            sfd.Filter = "Supported Documents(.rtf, .txt)|*.rtf;*.txt|Rich Text Documents(.rtf)|*.rtf|Plan Text Documents(.txt)|*.txt|All Files(.)|*.*"
             Dim ifd As Boolean?
             ifd = sfd.ShowDialog()
             If ifd Then
@@ -343,7 +350,7 @@ Partial Public Class MainWindow
         If CoreHelpers.RunningOnVista Or CoreHelpers.RunningOnWin7 Then
             Dim sfd As New CommonSaveFileDialog
             ' The default extension is applied when the typed file name has none.
-            sfd.DefaultExtension = "*.wav"
+            sfd.DefaultExtension = ".wav"
             Dim filter As CommonFileDialogFilterCollection = sfd.Filters
             Dim wavefilter As New CommonFileDialogFilter("Wave Sound", ".wav")
             filter.Add(wavefilter)
