@@ -10,8 +10,8 @@ Partial Public Class MainWindow
 
 
     Private Sub MainWindow_Initialized(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Initialized
-        Dim thr As New Thread(AddressOf Me.addhandlers)
-        thr.Start()
+        ' Run on the window's own thread, which owns the window and the skin resources.
+        addhandlers()
        
         ' When maximized, only the state is restored; the stored size and location stay as they
         ' were at the last close in Normal state.
@@ -242,7 +242,7 @@ Partial Public Class MainWindow
                             End If
                         Else
                             Dim browseFile As New SaveFileDialog
-                            browseFile.Filter = "Supported Documents(.rtf, .txt)|*.rtf;*.txt|Rich Text Documents(.rtf)|*.rtf|Plan Text Documents(.txt)|*.txt|All Files(.)|*."
+                            browseFile.Filter = "Supported Documents(.rtf, .txt)|*.rtf;*.txt|Rich Text Documents(.rtf)|*.rtf|Plan Text Documents(.txt)|*.txt|All Files(.)|*.*"
                             Dim result As Boolean? = browseFile.ShowDialog
                             ' ShowDialog returns Boolean?; if it is Nothing, "= True" yields
                             ' Nothing, which the If treats as False.

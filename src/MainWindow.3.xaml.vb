@@ -502,7 +502,7 @@ Partial Public Class MainWindow
 
                     Else
                         Dim SaveDialog As New SaveFileDialog()
-                        SaveDialog.Filter = "Supported Documents(.rtf, .txt)|*.rtf;*.txt|Rich Text Documents(.rtf)|*.rtf|Plan Text Documents(.txt)|*.txt|All Files(.)|*."
+                        SaveDialog.Filter = "Supported Documents(.rtf, .txt)|*.rtf;*.txt|Rich Text Documents(.rtf)|*.rtf|Plan Text Documents(.txt)|*.txt|All Files(.)|*.*"
 
                         If SaveDialog.ShowDialog() Then
                             MessageBox.Show("")

@@ -43,17 +43,21 @@ Partial Public Class MainWindow
         ' Only the file name is shown as the title, for example "docs\a.rtf" gives "a.rtf".
         SelectedDocument.SetDocumentTitle(inf.Name) ' Set the document title
         Dim stream As FileStream = System.IO.File.OpenRead(inf.FullName)
-        ' The range spans the entire document, so Load replaces everything already in the editor
-        ' instead of appending.
-        Dim textr As New System.Windows.Documents.TextRange(file.TBox.Document.ContentStart, file.TBox.Document.ContentEnd)
-        If inf.Extension.ToLowerInvariant() = ".rtf" Then ' Open file
-            textr.Load(stream, System.Windows.DataFormats.Rtf) ' Load as rtf
-            file.SetFileType("Rich Text Document") ' Set format
-        Else
-            textr.Load(stream, System.Windows.DataFormats.Text) ' Load as text
-        End If
-        ' Closed only after Load returns, since Load reads from the open stream.
-        stream.Close() ' Close stream
+        Try
+            ' The range spans the entire document, so Load replaces everything already in the editor
+            ' instead of appending.
+            Dim textr As New System.Windows.Documents.TextRange(file.TBox.Document.ContentStart, file.TBox.Document.ContentEnd)
+            If inf.Extension.ToLowerInvariant() = ".rtf" Then ' Open file
+                textr.Load(stream, System.Windows.DataFormats.Rtf) ' Load as rtf
+                file.SetFileType("Rich Text Document") ' Set format
+            Else
+                textr.Load(stream, System.Windows.DataFormats.Text) ' Load as text
+            End If
+        Finally
+            ' Closed only after Load returns, since Load reads from the open stream, and also when
+            ' Load throws, so the file is not left locked.
+            stream.Close() ' Close stream
+        End Try
         ' The format is set after the stream is closed; ".rtf" was already labelled above and is
         ' skipped here, and any other extension is stored as it stands, for example ".log".
         If inf.Extension.ToLowerInvariant() = ".txt" Then
