@@ -28,6 +28,7 @@ Imports MS.WindowsAPICodePack.Internal
 Imports Odyssey.Ribbon
 Imports Odyssey.Controls
 Imports Odyssey
+Imports Odyssey.Views
 Partial Public Class MainWindow
     Inherits Odyssey.Controls.RibbonWindow
 

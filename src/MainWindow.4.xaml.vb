@@ -1,4 +1,0 @@
-Partial Public Class MainWindow
-    Inherits Odyssey.Controls.RibbonWindow
-
-End Class
