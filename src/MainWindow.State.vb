@@ -181,12 +181,8 @@ Partial Public Class MainWindow
             My.Settings.MainWindow_Max = False
             ' Convert.ToInt32 rounds the device-independent values to the nearest integer, with
             ' halves going to the even number.
-            Dim a As Integer = Convert.ToInt32(Me.ActualWidth)
-            Dim b As Integer = Convert.ToInt32(Me.ActualHeight)
-            My.Settings.MainWindow_Size = New Size(a, b)
-            Dim c As Integer = Convert.ToInt32(Me.Left)
-            Dim d As Integer = Convert.ToInt32(Me.Top)
-            My.Settings.MainWindow_Loc = New Point(c, d)
+            My.Settings.MainWindow_Size = New Size(Convert.ToInt32(Me.ActualWidth), Convert.ToInt32(Me.ActualHeight))
+            My.Settings.MainWindow_Loc = New Point(Convert.ToInt32(Me.Left), Convert.ToInt32(Me.Top))
         End If
         My.Settings.Options_HideRibbonbar = RibbonbarMenuItem.IsChecked
 
@@ -209,9 +205,9 @@ Partial Public Class MainWindow
                 ' The current content is written as RTF to a fixed temp file before the prompt is
                 ' shown; FileMode.Create overwrites the file each time.
                 Dim fs As Stream = File.Open(My.Computer.FileSystem.SpecialDirectories.Temp + "\TVPre.rtf", FileMode.Create)
-                Dim thing As New TextRange(SelectedDocument.TBox.Document.ContentStart, SelectedDocument.TBox.Document.ContentEnd)
+                Dim content As New TextRange(SelectedDocument.TBox.Document.ContentStart, SelectedDocument.TBox.Document.ContentEnd)
 
-                thing.Save(fs, DataFormats.Rtf)
+                content.Save(fs, DataFormats.Rtf)
                 fs.Close()
                 message.ShowDialog()
                 ' The dialog result is matched only against "Yes" and "No"; any other value,
@@ -365,9 +361,8 @@ Partial Public Class MainWindow
                 ' The size is the length on disk, not of unsaved edits. It is divided by 1024 and
                 ' rounded: 1536 bytes gives 2 KB, 2560 bytes gives 2 KB because halves round to
                 ' even, and a file under 512 bytes shows 0 KB.
-                Dim bytes As Double = My.Computer.FileSystem.GetFileInfo(SelectedDocument.DocumentName).Length / 1024
-                Dim f As Integer = Convert.ToInt32(bytes)
-                SizeButton.Content = "Size: " + f.ToString + " KB"
+                Dim kilobytes As Double = My.Computer.FileSystem.GetFileInfo(SelectedDocument.DocumentName).Length / 1024
+                SizeButton.Content = "Size: " + Convert.ToInt32(kilobytes).ToString + " KB"
             Else
                 SizeButton.Content = "Size: 0 KB"
             End If
