@@ -300,11 +300,9 @@ Partial Public Class MainWindow
                 ' paths with spaces intact. 7z runs in the application folder, so the relative source
                 ' path names the folder of the copy. Every file in that folder goes into the
                 ' archive.
-                Dim a As String = "a """ & sfd.FileName & """ .\Tools\temp\*"
-                zpsi.Arguments = a
+                zpsi.Arguments = "a """ & sfd.FileName & """ .\Tools\temp\*"
                 zpsi.WindowStyle = ProcessWindowStyle.Hidden
-                Dim zenc As New Process
-                zenc = Process.Start(zpsi)
+                Dim zenc As Process = Process.Start(zpsi)
                 ' The export waits for 7z to finish so the temporary file is not deleted while it
                 ' is still being read.
                 zenc.WaitForExit()
@@ -335,11 +333,9 @@ Partial Public Class MainWindow
                 Dim zpsi As New ProcessStartInfo(My.Application.Info.DirectoryPath & "\Tools\7z.exe")
                 zpsi.CreateNoWindow = True
                 zpsi.WorkingDirectory = My.Application.Info.DirectoryPath
-                Dim a As String = "a """ & sfd.FileName & """ .\Tools\temp\*"
-                zpsi.Arguments = a
+                zpsi.Arguments = "a """ & sfd.FileName & """ .\Tools\temp\*"
                 zpsi.WindowStyle = ProcessWindowStyle.Hidden
-                Dim zenc As New Process
-                zenc = Process.Start(zpsi)
+                Dim zenc As Process = Process.Start(zpsi)
                 zenc.WaitForExit()
                 My.Computer.FileSystem.DeleteFile(tbfi.FullName)
             End If
