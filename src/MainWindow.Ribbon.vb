@@ -328,7 +328,7 @@ Partial Public Class MainWindow
                 ' Resume comes before Speak because a paused voice stays paused. Without a purge
                 ' flag, the new text is queued after any text left from the pause.
                 vox.Resume()
-                vox.Speak(SelectedDocument.TBox.Selection.Text.ToString, SpeechVoiceSpeakFlags.SVSFlagsAsync)
+                vox.Speak(SelectedDocument.TBox.Selection.Text, SpeechVoiceSpeakFlags.SVSFlagsAsync)
             Catch ex As Exception
                 MessageBox.Show("TTS Error")
             End Try
@@ -368,7 +368,6 @@ Partial Public Class MainWindow
                 Next
 
             Else
-                Dim TabCellTemp As New TabItem
                 IsGlassEnabled = False
                 GlassHelper.DisableGlassFrame(Me)
 
