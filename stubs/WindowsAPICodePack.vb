@@ -57,7 +57,7 @@ Namespace Microsoft.WindowsAPICodePack.Dialogs
         Public Function ShowDialog() As CommonFileDialogResult
             Dialog.Filter = String.Join("|", Filters)
             Dialog.Title = Title
-            ' The callers write the default extension as ".rtf" or "*.wav"; WPF takes it bare.
+            ' The callers write the default extension with its period, ".rtf" or ".wav"; WPF takes it bare.
             If DefaultExtension IsNot Nothing Then Dialog.DefaultExt = DefaultExtension.TrimStart("."c)
             Return If(Dialog.ShowDialog() = True, CommonFileDialogResult.Ok, CommonFileDialogResult.Cancel)
         End Function
